@@ -16,7 +16,7 @@ Public Class Common
 
         ' Frames run from the throw point outward, so the last line is the outermost frame the
         ' exception passed through.
-        Dim linesArray As String() = strm1.Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim linesArray As String() = strm1.Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
 
         Dim res As String = linesArray.LastOrDefault
         log("Última línea: " & res)
