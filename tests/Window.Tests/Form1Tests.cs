@@ -85,24 +85,19 @@ public class Form1Tests : IDisposable
         Assert.Equal("    \"0xabc\",", Line(5));
     }
 
-    [Fact]
-    public void Auto_buy_rewrites_line_7()
+    // Auto Buy and Auto Sell: each toggle, off and back, rewrites the flag's line.
+    [Theory]
+    [InlineData("CheckBox1", 7, "buy")]
+    [InlineData("CheckBox2", 8, "autosell")]
+    public void Flag_rewrites_its_line(string box, int number, string key)
     {
         Open();
-        Find<CheckBox>("CheckBox1").Checked = false;
-        Assert.Equal("  buy: 0,", Line(7));
-        Find<CheckBox>("CheckBox1").Checked = true;
-        Assert.Equal("  buy: 1,", Line(7));
-    }
-
-    [Fact]
-    public void Auto_sell_rewrites_line_8()
-    {
-        Open();
-        Find<CheckBox>("CheckBox2").Checked = true;
-        Assert.Equal("  autosell: 1,", Line(8));
-        Find<CheckBox>("CheckBox2").Checked = false;
-        Assert.Equal("  autosell: 0,", Line(8));
+        var flag = Find<CheckBox>(box);
+        for (int toggle = 0; toggle < 2; toggle++)
+        {
+            flag.Checked = !flag.Checked;
+            Assert.Equal("  " + key + ": " + (flag.Checked ? "1" : "0") + ",", Line(number));
+        }
     }
 
     [Fact]
