@@ -28,9 +28,10 @@ Public Class Common
     ''' gives 14:05:30. Any time already in fec is added to, not replaced.
     ''' </summary>
     Public Shared Function sumarHoraActualAFecha(ByVal fec As DateTime) As DateTime
-        fec = fec.AddMinutes(Now.Minute)
-        fec = fec.AddHours(Now.Hour)
-        fec = fec.AddSeconds(Now.Second)
+        Dim ahora As DateTime = Now
+        fec = fec.AddMinutes(ahora.Minute)
+        fec = fec.AddHours(ahora.Hour)
+        fec = fec.AddSeconds(ahora.Second)
         Return fec
     End Function
 
@@ -71,7 +72,7 @@ Public Class Common
     End Function
 
     Public Shared Sub mostrarError(ByVal mensage As String, ByVal resp As System.Web.HttpResponse)
-        resp.Redirect("error.asp?msg=" & mensage)
+        resp.Redirect("error.asp?msg=" & System.Web.HttpUtility.UrlEncode(mensage))
     End Sub
 
     Public Shared Function TestNull(ByVal value As Object, ByVal defaultValue As Object) As Object

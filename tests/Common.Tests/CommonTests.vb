@@ -93,15 +93,17 @@ Public Class CommonTests
         Assert.Equal(12.5D, G.Common.ConvertToDecimal("12,5"))
     End Sub
 
-    <Fact>
-    Public Sub MostrarError_redirects_to_the_error_page()
+    <Theory>
+    <InlineData("boom", "/error.asp?msg=boom")>
+    <InlineData("a&b=c#d", "/error.asp?msg=a%26b%3dc%23d")>
+    Public Sub MostrarError_redirects_to_the_error_page(ByVal mensage As String, ByVal location As String)
         Dim response As New HttpResponse(New StringWriter())
         Dim context As New HttpContext(New HttpRequest("", "http://localhost/", ""), response)
         Try
-            G.Common.mostrarError("boom", response)
+            G.Common.mostrarError(mensage, response)
         Catch ex As ThreadAbortException
             Thread.ResetAbort()
         End Try
-        Assert.Equal("/error.asp?msg=boom", response.RedirectLocation)
+        Assert.Equal(location, response.RedirectLocation)
     End Sub
 End Class
