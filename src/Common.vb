@@ -12,14 +12,12 @@ Public Class Common
         log("Origen: " & ex.Source)
         log("Método: " & ex.TargetSite.ToString())
         log("StackTrace: " & ex.StackTrace)
-        Dim strm1 As String = ex.StackTrace
 
         ' Frames run from the throw point outward, so the last line is the outermost frame the
         ' exception passed through.
-        Dim linesArray As String() = strm1.Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
+        Dim linesArray As String() = ex.StackTrace.Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
 
-        Dim res As String = linesArray.LastOrDefault
-        log("Última línea: " & res)
+        log("Última línea: " & linesArray.LastOrDefault)
         log("-------")
     End Sub
 
