@@ -604,19 +604,19 @@ namespace G
             linenumber = 5;
             // All commas and quotes are stripped, not just the outer ones. For example, the line `
             // "ABC",` becomes "ABC", but any comma or quote inside the value is lost too.
-            string acon = File.ReadAllLines("tokens.js").ElementAt(linenumber).ToString();
+            string acon = File.ReadAllLines("tokens.js").ElementAt(linenumber);
             acon = acon.Replace(",", "");
             acon = acon.Replace("\"", "");
             TextBox1.Text = acon.Trim();
-            string autosS = File.ReadAllLines("tokens.js").ElementAt(autos).ToString();
+            string autosS = File.ReadAllLines("tokens.js").ElementAt(autos);
             autosS = autosS.Replace(",", "");
             // Only the key text is removed, and the result is trimmed before comparing, so "
             // autosell: 1," reads as "1". Any value other than "1" leaves the box unchecked.
             autosS = autosS.Replace("autosell:", "");
-            string buyS = File.ReadAllLines("tokens.js").ElementAt(buy).ToString();
+            string buyS = File.ReadAllLines("tokens.js").ElementAt(buy);
             buyS = buyS.Replace(",", "");
             buyS = buyS.Replace("buy:", "");
-            string am = File.ReadAllLines("tokens.js").ElementAt(amou).ToString();
+            string am = File.ReadAllLines("tokens.js").ElementAt(amou);
             am = am.Replace(",", "");
             am = am.Replace("buyAmount:", "");
             // This assignment raises amount_TextChanged, which rewrites lines 2 and 9 of
